@@ -1,0 +1,17 @@
+Public Class FormConfirm
+
+
+    Private Sub FormConfirm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        ' Each button closes the dialog with its result: Yes clears the scores, No keeps them.
+        btnYes.DialogResult = DialogResult.Yes
+        btnNo.DialogResult = DialogResult.No
+    End Sub
+
+    Private Sub FormConfirm_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+        System.Media.SystemSounds.Exclamation.Play()
+        Dim g As Graphics = Me.CreateGraphics()
+        Dim WarningIcon As Icon = SystemIcons.Warning
+        g.DrawIcon(WarningIcon, 20, 20)
+    End Sub
+
+End Class
