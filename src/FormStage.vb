@@ -741,7 +741,7 @@ Public Class FormStage
                     ' This blocks the UI thread for 0.8 s before the mark appears.
                     System.Threading.Thread.Sleep(800)
                     PicQuestionArea.SizeMode = PictureBoxSizeMode.Zoom
-                    PicQuestionArea.Image = Image.FromFile(Application.StartupPath + "\Parts\maru.jpg")
+                    PicQuestionArea.Image = Image.FromFile(IO.Path.Combine(Application.StartupPath, "Parts", "maru.jpg"))
                     SoundPlayerMaru.Play()
                     SoundPlayerMaru.Dispose()
                 End If
@@ -815,7 +815,10 @@ Public Class FormStage
                     FormMain.Show()
                 Else
                     '（Mainを閉じたい）
-                    FormMain.Close()
+                    ' The stage closes first, and FormMain only after this dialog's loop has ended:
+                    ' some platforms keep a form open while a modal dialog above it is showing.
+                    Me.Close()
+                    FormMain.BeginInvoke(New MethodInvoker(AddressOf FormMain.Close))
 
                 End If
             End If
@@ -912,8 +915,10 @@ Public Class FormStage
 
     End Sub
 
-    Private Sub PicAdvice_MouseWheel(sender As Object, e As MouseEventArgs) Handles PicAdvice.MouseWheel
+    Private Sub PicAdvice_MouseWheel(sender As Object, e As MouseEventArgs) Handles PicAdvice.MouseWheel, Me.MouseWheel
         'マウスホイールのスクロールでも同じようにVSBを設定することが可能となる
+        ' Where the wheel goes to the focused button instead of the panel under the pointer, it
+        ' reaches the form, which scrolls the hints too.
 
         'VSBが有効の時にしか動作しない
         If VSBAdvice.Enabled = False Then Exit Sub
