@@ -27,13 +27,6 @@ Public Class GetQues7
 
         Dim rnd As New Random
 
-        Dim DA3 = Function(co As Integer) As String
-
-                      If co = 0 Then Return ""
-                      Return CStr(co) & "&"
-
-                  End Function
-
         Dim w1, a, b, w2, c, d As Integer '計算式の{w1&a/b+w2&c/d}式化整数、分子、分母
 
         For i = 1 To 5
@@ -59,7 +52,7 @@ Public Class GetQues7
                 w2 = rnd.Next(1, w1)
             End If
 
-            Dim q As String = DA3(w1) & CStr(a) & "/" & CStr(b) & Ope & DA3(w2) & CStr(c) & "/" & CStr(d)
+            Dim q As String = CStr(w1) & "&" & CStr(a) & "/" & CStr(b) & Ope & CStr(w2) & "&" & CStr(c) & "/" & CStr(d)
 
             Question.Add(q)  ' 問題
 
