@@ -124,13 +124,15 @@ Module Drive
     End Function
 
     ''' <summary>
-    ''' Answers one question from 問題 to its last row.
+    ''' Answers one question from 問題 to its last row; without JudgeLast the last row is shown
+    ''' but not answered, so that the question (and the stage) stays open.
     ''' </summary>
-    Sub PlayQuestion(ByVal Stage As FormStage, ByVal Number As Integer, Optional ByVal Mixed As Boolean = False)
+    Sub PlayQuestion(ByVal Stage As FormStage, ByVal Number As Integer, Optional ByVal Mixed As Boolean = False, Optional ByVal JudgeLast As Boolean = True)
         Stage.BtnQuestion.PerformClick()
-        For Each Row As String In Rows(Main().Question(Number), Mixed)
+        Dim Steps As List(Of String) = Rows(Main().Question(Number), Mixed)
+        For i As Integer = 0 To Steps.Count - 1
             Stage.BtnNext.PerformClick()
-            AnswerRow(Stage, Row)
+            If JudgeLast OrElse i < Steps.Count - 1 Then AnswerRow(Stage, Steps(i))
         Next
     End Sub
 

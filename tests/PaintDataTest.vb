@@ -56,9 +56,10 @@ Public Class PaintDataTest
             PlayStage(7, Sub(Stage)
                              Assert.False(Stage.VSBAdvice.Enabled)
                              '行の一番多い問題のアドバイスは、その行数に合わせた欄より高い
+                             '（その問題の最後の行は答えない：５問目でもステージが終わらないように）
                              Dim Longest As Integer = Enumerable.Range(0, 5).OrderByDescending(Function(i) Rows(Form.Question(i)).Count).First
                              For Number As Integer = 0 To Longest
-                                 PlayQuestion(Stage, Number)
+                                 PlayQuestion(Stage, Number, JudgeLast:=Number < Longest)
                              Next
                              Assert.True(Stage.VSBAdvice.Enabled)
                              Assert.Equal(Stage.VSBAdvice.Maximum, Stage.VSBAdvice.Value)
