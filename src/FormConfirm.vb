@@ -12,6 +12,7 @@ Public Class FormConfirm
         Dim g As Graphics = Me.CreateGraphics()
         Dim WarningIcon As Icon = SystemIcons.Warning
         g.DrawIcon(WarningIcon, 20, 20)
+        g.Dispose()
     End Sub
 
 End Class

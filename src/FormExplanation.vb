@@ -134,6 +134,7 @@ Public Class FormExplanation
                 e.Graphics.DrawString(DrawString, DrawFont, DrawStringColor, DrawX, DrawY)
             Next
         Next
+        DrawBaseFont.Dispose()
 
     End Sub
 

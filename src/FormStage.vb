@@ -16,8 +16,8 @@ Public Class FormStage
     ''' </summary>
     Dim AnsCount As Integer
     ''' <summary>
-    ''' Grows on every failed check, so each retry of the same row lowers the score without adding
-    ''' to AnsCount.
+    ''' Grows on every failed check, so each retry of the same row lowers the score, down to zero,
+    ''' without adding to AnsCount.
     ''' </summary>
     Dim IncorrectAnsCount As Integer
 
@@ -49,6 +49,7 @@ Public Class FormStage
 
     Dim NFnt As New Font("メイリオ", 15)    '問題式用フォント
     Dim SFnt As New Font("メイリオ", 16)    '記号用フォント
+    Dim BFnt As New Font("メイリオ", 12)    '点滅ラベル用フォント
 
     '行送り用定数
     Const LFU As Single = 22.0F '必ず1行分は使用するので
@@ -281,12 +282,13 @@ Public Class FormStage
         Dim RemoveTargetLabelList As New List(Of Label)
         For Each RC As Control In PicQuestionArea.Controls
             If TypeOf RC Is Label _
-                AndAlso RC.Name IsNot LblBlink Then
+                AndAlso RC IsNot LblBlink Then
                 RemoveTargetLabelList.Add(RC)
             End If
         Next
         For Each RemoveLabel As Label In RemoveTargetLabelList
             PicQuestionArea.Controls.Remove(RemoveLabel)
+            RemoveLabel.Dispose()
         Next
 
         Advice = New List(Of String)
@@ -410,7 +412,7 @@ Public Class FormStage
                 .Parent = PicQuestionArea
                 .AutoSize = True
                 .Location = New Point(10, 10)
-                .Font = New Font("メイリオ", 12)
+                .Font = BFnt
                 .Text = "「問題」ボタンを" + vbCrLf + "　　クリックしてください。"
                 .BackColor = PicQuestionArea.BackColor
                 .ForeColor = Color.Blue
@@ -671,7 +673,8 @@ Public Class FormStage
 
                 '式を作る
                 Dim FWLeft As Func(Of String, String) = Function(pNum As String) If(pNum = "&", "", pNum)
-                AnswerFormula = FWLeft(PormulaAL(0)) + PormulaAL(1) + "/" + PormulaAL(2) + AddSubs + FWLeft(PormulaBL(0)) + PormulaBL(1) + "/" + PormulaBL(2)
+                ' A term with only a whole-number cell leaves "&/" behind, which is dropped.
+                AnswerFormula = (FWLeft(PormulaAL(0)) + PormulaAL(1) + "/" + PormulaAL(2) + AddSubs + FWLeft(PormulaBL(0)) + PormulaBL(1) + "/" + PormulaBL(2)).Replace("&/", "")
 
             Case FractionType.Three 'Co Nume Deno
                 Dim PormulaAL(4) As String
@@ -710,7 +713,7 @@ Public Class FormStage
 
                 '式を作る
                 Dim FWLeft As Func(Of String, String) = Function(pNum As String) If(pNum = "&", "", pNum)
-                AnswerFormula = FWLeft(PormulaAL(0)) + PormulaAL(1) + "/" + PormulaAL(2) + AddSubs + FWLeft(PormulaBL(0)) + PormulaBL(1) + "/" + PormulaBL(2) + AddSubs + FWLeft(PormulaCL(0)) + PormulaCL(1) + "/" + PormulaCL(2)
+                AnswerFormula = (FWLeft(PormulaAL(0)) + PormulaAL(1) + "/" + PormulaAL(2) + AddSubs + FWLeft(PormulaBL(0)) + PormulaBL(1) + "/" + PormulaBL(2) + AddSubs + FWLeft(PormulaCL(0)) + PormulaCL(1) + "/" + PormulaCL(2)).Replace("&/", "")
 
         End Select
 
@@ -771,8 +774,8 @@ Public Class FormStage
             If Phase = LastPhase Then   'ステージ終了
 
                 '正答率
-                Dim percentResult As Integer = 100 * (AnsCount - IncorrectAnsCount) \ AnsCount
-                Dim Inc As Integer = AnsCount - IncorrectAnsCount
+                Dim percentResult As Integer = Math.Max(0, 100 * (AnsCount - IncorrectAnsCount) \ AnsCount)
+                Dim Inc As Integer = Math.Max(0, AnsCount - IncorrectAnsCount)
                 Dim ResultWriter As New IO.StreamWriter(Application.StartupPath + "\Parts\result.txt", True, System.Text.Encoding.GetEncoding("shift_jis"))
                 ' One line per finished stage, "stage,correct,rows", appended in Shift_JIS.
                 ResultWriter.WriteLine(NowStage.ToString + "," + Inc.ToString + "," + AnsCount.ToString)
@@ -884,6 +887,7 @@ Public Class FormStage
 
 
         Next
+        NFnt.Dispose()
 
     End Sub
     Private Function GetWorldHeight(ByVal Data As List(Of String)) As Single

@@ -256,13 +256,14 @@ Public Class HCalc
 
                 Else
                     ' 分子　計算　一つめ分子＜二つめ分子なら分数部から1を整数部へ
-                    If q1 > q2 Then
+                    If q1 >= q2 Then
                         ' その通り
                         Advice.Add("整数の差、分子の差をそれぞれ計算します。" & vbCr &
                                    Blu & "2" & Blk & "&" & Red & "3" & Blk & "/6－" & Blu & "1" & Blk & "&" & Red & "2" & Blk & "/6=" & Blu & "1" & Blk & "&" & Red & "1" & Blk & "/6")
                         Sbs1 = s1 - s2
                         Sbs2 = q1 - q2
-                        Formula = DA3(Sbs1) & CStr(Sbs2) & "/" & CStr(d)
+                        ' Equal numerators leave the whole number alone, e.g. 3&2/6－1&2/6 = 2.
+                        Formula = If(Sbs2 = 0, CStr(Sbs1), DA3(Sbs1) & CStr(Sbs2) & "/" & CStr(d))
 
                     Else
                         ' くりさげ
@@ -270,8 +271,7 @@ Public Class HCalc
                         Advice.Add("最初の分数の整数から「１」を分子に" & vbCr &
                                    "くりさげます。" & vbCr &
                                    Blu & "3&2/6" & Blk & "-1&3/6=" & Blu & "2&8/6" & Blk & "-1&3/6")
-                        ' Equal numerators also take this path. e.g. 3&2/6-1&3/6: s1 = 2 and q1 =
-                        ' 2+6 = 8, giving 2&8/6-1&3/6 = 1&5/6.
+                        ' e.g. 3&2/6-1&3/6: s1 = 2 and q1 = 2+6 = 8, giving 2&8/6-1&3/6 = 1&5/6.
                         s1 -= 1
                         q1 += d
                         Formula = DA3(s1) & CStr(q1) & "/" & CStr(d) & Alfa & CStr(s2) & "&" & CStr(q2) & "/" & CStr(d) 'markImpropar
@@ -293,20 +293,21 @@ Public Class HCalc
 
                 ' Carrying comes before reducing, so the reduce step sees the fractional part
                 ' only. e.g. 1&4/6+1&5/6 = 2&9/6, carry to 3&3/6, reduce to 3&1/2.
-                If Sbs2 > d Then       '帯分数を作る分子が分母より大きい時
+                If Sbs2 >= d Then       '帯分数を作る分子が分母以上の時
 
                     Advice.Add("分子が分母より大きいので、分子を整数部分に" & vbCr &
                                "くりあげます。")
                     Sbs1 += Sbs2 \ d
                     Sbs2 = Sbs2 Mod d
 
-                    Formula = CStr(Sbs1) & "&" & CStr(Sbs2) & "/" & CStr(d)
+                    ' A numerator equal to the denominator carries whole, e.g. 2&6/6 = 3.
+                    Formula = CStr(Sbs1) & If(Sbs2 = 0, "", "&" & CStr(Sbs2) & "/" & CStr(d))
 
                     RightAnswer.Add(Formula)
 
                 End If
 
-                If GCD(Sbs2, d) <> 1 Then
+                If Sbs2 <> 0 AndAlso GCD(Sbs2, d) <> 1 Then
 
                     CanReduct = True
                     Advice.Add("約分します。(分子、分母を共通な約数でわる)" & vbCr &
@@ -317,7 +318,7 @@ Public Class HCalc
                     Sbs2 \= cd
                     d \= cd
 
-                    Formula = CStr(Sbs1) & "&" & CStr(Sbs2) & "/" & CStr(d)
+                    Formula = DA3(Sbs1) & CStr(Sbs2) & "/" & CStr(d)
 
                     RightAnswer.Add(Formula)
 

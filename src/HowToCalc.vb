@@ -175,12 +175,13 @@ Public Class HowToCalc
 
                 Else
                     '分数の部分で引けない時
-                    If Nume1 > Nume2 Then
+                    If Nume1 >= Nume2 Then
                         Advice.Add("整数の差、分子の差をそれぞれ計算します。" & vbCr &
                                    "ò2ð&ó3ð/6－ò1ð&ó2ð/6=ò1ð&ó1ð/6")
                         Intg = Intg1 - Intg2
                         Nume = Nume1 - Nume2
-                        Formula = GetIntDeno(Intg) & CStr(Nume) & "/" & CStr(Deno)
+                        ' Equal fraction parts leave the whole number alone, e.g. 3&2/6－1&2/6 = 2.
+                        Formula = If(Nume = 0, CStr(Intg), GetIntDeno(Intg) & CStr(Nume) & "/" & CStr(Deno))
                         RightAnswer.Add(Formula)
 
                     Else

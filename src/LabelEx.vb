@@ -48,6 +48,7 @@ Public Class LabelEx
                     '指定された色で枠線を描画
                     Dim p As New Drawing.Pen(_CustomBorderColor)
                     g.DrawRectangle(p, 0, 0, Me.Width - 1, Me.Height - 1)
+                    p.Dispose()
                 End If
             End Using
 

@@ -48,6 +48,46 @@ Public Class StageTest
     End Sub
 
     <Fact>
+    Public Sub MoreFailedChecksThanRowsScoreZeroAndNotBelow()
+        Dim RowCount As Integer = 0
+        Dim Message As String = ""
+        Try
+            Dim Form As FormMain = StartMain()
+            Form.Marutsuke = False
+            Form.Sound = False
+            PlayStage(1, Sub(Stage)
+                             RowCount = Form.Question.Sum(Function(q) Rows(q).Count)
+                             Stage.BtnQuestion.PerformClick()
+                             Dim First As List(Of String) = Rows(Form.Question(0))
+                             Stage.BtnNext.PerformClick()
+                             AnswerRow(Stage, First(0).Replace("/", "1/"))
+                             For Attempt As Integer = 1 To RowCount
+                                 Stage.BtnJudge.PerformClick()
+                             Next
+                             For Each Row As String In First
+                                 If Row IsNot First(0) Then Stage.BtnNext.PerformClick()
+                                 AnswerRow(Stage, Row)
+                             Next
+                             For Number As Integer = 1 To 3
+                                 PlayQuestion(Stage, Number)
+                             Next
+                             Dim Dialog As FormTryOrNot = 小５分数のたし算とひき算.My.MyProject.Forms.FormTryOrNot
+                             WhenShown(Dialog, Sub()
+                                                   Message = Dialog.LblMsg.Text
+                                                   Dialog.btnYes.PerformClick()
+                                               End Sub)
+                             PlayQuestion(Stage, 4)
+                         End Sub)
+            Assert.Contains("終わりだよ。 0 点です。", Message)
+            Assert.Equal({$"1,0,{RowCount}"}, File.ReadAllLines(PartsFile("result.txt")))
+        Finally
+            Main().Dispose()
+            小５分数のたし算とひき算.My.MyProject.Forms.FormTryOrNot.Dispose()
+            ClearParts()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub NoAfterTheLastQuestionEndsTheProgram()
         Try
             Dim Form As FormMain = StartMain()
