@@ -18,13 +18,6 @@ Public Class GetQues1
 
         Dim rnd As New Random
 
-        Dim DA3 = Function(co As Integer) As String
-
-                      If co = 0 Then Return ""
-                      Return CStr(co) & "&"
-
-                  End Function
-
         Dim a, b, c, d As Integer '計算式の{a/b+c/d}式化分子、分母
 
         ' ** 問題-計算式設定 *************************
@@ -82,8 +75,6 @@ Public Class GetQues1
 
         Next
 
-        result = result
-
         Return result
 
     End Function
@@ -91,8 +82,6 @@ Public Class GetQues1
     Public Function LCM(N1 As Integer, N2 As Integer) As Integer
 
         Dim result As Integer = Math.Abs(N1 * N2 \ GCD(N1, N2))
-
-        result = result
 
         Return result
 

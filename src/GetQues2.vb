@@ -18,11 +18,6 @@ Public Class GetQues2
 
         Dim rnd As New Random
 
-        Dim DA3 = Function(co As Integer) As String
-                      If co = 0 Then Return ""
-                      Return CStr(co) & "&"
-                  End Function
-
         Dim a, b, c, d As Integer '計算式の{a/b-c/d}式化分子、分母
 
         ' ** 問題-計算式設定 ***************************
@@ -98,7 +93,6 @@ Public Class GetQues2
             End If
         Next
 
-        result = result  'outパラメータが分からなかったのでこうなった。
         Return result
 
     End Function
@@ -107,7 +101,6 @@ Public Class GetQues2
 
         Dim result As Integer = Math.Abs(N1 * N2 \ GCD(N1, N2))
 
-        result = result  'outパラメータが分からなかったのでこうなった。
         Return result
 
     End Function

@@ -18,13 +18,6 @@ Public Class GetQues3
 
         Dim rnd As New Random
 
-        Dim DA3 = Function(co As Integer) As String
-
-                      If co = 0 Then Return ""
-                      Return CStr(co) & "&"
-
-                  End Function
-
         Dim a, b, c, d As Integer '計算式の{a/b+c/d}式化分子、分母
 
         Dim b_ijo As New List(Of String)
@@ -126,7 +119,6 @@ Public Class GetQues3
             End If
         Next
 
-        result = result  'outパラメータがわからない(拘りで)
         Return result
 
     End Function
@@ -135,7 +127,6 @@ Public Class GetQues3
 
         Dim result As Integer = Math.Abs(N1 * N2 \ GCD(N1, N2))
 
-        result = result  'outパラメータがわからない(拘りで)
         Return result
 
     End Function

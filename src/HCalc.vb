@@ -511,8 +511,6 @@ Public Class HCalc
             End If
         Next
 
-        result = result
-
         Return result
 
     End Function
@@ -524,8 +522,6 @@ Public Class HCalc
     Public Function LCM(N1 As Integer, N2 As Integer) As Integer
 
         Dim result As Integer = Math.Abs(N1 * N2 \ GCD(N1, N2))
-
-        result = result
 
         Return result
 
