@@ -479,9 +479,9 @@ Public Class FormStage
         ' A formula is split on "+" if it holds one, otherwise on the full-width "－". The term
         ' count then picks the layout.
         If Formula.Contains("+") Then MarkT = "+"c Else MarkT = "－"c
-        Dim Termss As String() = Formula.Split(New Char() {MarkT})
+        Dim Terms As String() = Formula.Split(New Char() {MarkT})
 
-        Select Case Termss.Length
+        Select Case Terms.Length
             Case 2
                 SetTwoFraction(Formula, YL) '２項の計算を行う処理
                 ' Turns the question's cells into plain labels at once. From here on, the only
@@ -528,9 +528,9 @@ Public Class FormStage
         Dim Formula As String = RightAnswer(Phase - 1)
         Dim MarkT As Char
         If Formula.Contains("+") Then MarkT = "+"c Else MarkT = "－"c
-        Dim Termss As String() = Formula.Split(New Char() {MarkT})
+        Dim Terms As String() = Formula.Split(New Char() {MarkT})
 
-        Select Case Termss.Length
+        Select Case Terms.Length
             Case 2  '帯分数＋帯分数　（帯分数が１つのみで、答えに仮分数が混じる場合もあるので「1つ」という条件を指定しない）
                 TypeToAnswer = FractionType.Two
                 SetTwoFraction(Formula, YL)    '求めたい項を提示表示する
@@ -539,7 +539,7 @@ Public Class FormStage
                 SetThreeFraction(Formula, YL)
                 TypeToAnswer = FractionType.Three
             Case Else  '通分の問題か、DisBetTypesの問題（７or８)　もしくは同時通分の最後の答え（６）
-                If Termss.Length = 1 AndAlso Formula.Contains("/") Then
+                If Terms.Length = 1 AndAlso Formula.Contains("/") Then
                     SetFraction(Formula, YL, "A")
                     TypeToAnswer = FractionType.One
                 Else
@@ -575,10 +575,10 @@ Public Class FormStage
 
         ' Phase 1 gives U+2460 (①), phase 2 gives ②. The circled digits run without a gap only up
         ' to ⑳.
-        Dim MarkER As String = ChrW(&H2460 + Phase - 1)
+        Dim StepMark As String = ChrW(&H2460 + Phase - 1)
         ' Advice accumulates for the whole question, and the paint data is rebuilt from the full
         ' list each time.
-        ThisAdvice.Add(MarkER + Advice(Phase - 1))
+        ThisAdvice.Add(StepMark + Advice(Phase - 1))
         Dim ThisFormulaAdvice As New FractionOnlyBuildPaintData(ThisAdvice)
         AdvicePaintData = ThisFormulaAdvice.Result
 
@@ -609,19 +609,19 @@ Public Class FormStage
         ' are compared exactly. "03" therefore never matches "3".
         Select Case TypeToAnswer
             Case FractionType.Non
-                Dim PormulaAL(4) As String
+                Dim TermA(4) As String
                 For Each Lex As LabelEx In LblList
 
                     Select Case Lex.Name
                         Case "CoA"
-                            PormulaAL(0) = Lex.Text
+                            TermA(0) = Lex.Text
 
                     End Select
 
                 Next
-                AnswerFormula = PormulaAL(0)
+                AnswerFormula = TermA(0)
             Case FractionType.One   '分数１つだけの答え
-                Dim PormulaAL(4) As String
+                Dim TermA(4) As String
                 For Each Lex As LabelEx In LblList
 
                     Select Case Lex.Name
@@ -630,35 +630,35 @@ Public Class FormStage
                             ' coefficient box is empty. If no CoA cell exists, the entry stays
                             ' Nothing, which concatenates as empty. Example: 2, 3, 4 gives
                             ' "2&3/4"; empty, 3, 4 gives "3/4".
-                            PormulaAL(0) = Lex.Text + "&"
+                            TermA(0) = Lex.Text + "&"
                         Case "NumeA"
-                            PormulaAL(1) = Lex.Text
+                            TermA(1) = Lex.Text
                         Case "DenoA"
-                            PormulaAL(2) = Lex.Text
+                            TermA(2) = Lex.Text
                     End Select
                 Next
 
                 Dim FWLeft As Func(Of String, String) = Function(pNum As String) If(pNum = "&", "", pNum)
-                AnswerFormula = FWLeft(PormulaAL(0)) + PormulaAL(1) + "/" + PormulaAL(2)
+                AnswerFormula = FWLeft(TermA(0)) + TermA(1) + "/" + TermA(2)
 
             Case FractionType.Two 'Co Nume Deno
-                Dim PormulaAL(4) As String
-                Dim PormulaBL(4) As String
+                Dim TermA(4) As String
+                Dim TermB(4) As String
                 For Each Lex As LabelEx In LblList
 
                     Select Case Lex.Name
                         Case "CoA"
-                            PormulaAL(0) = Lex.Text + "&"
+                            TermA(0) = Lex.Text + "&"
                         Case "NumeA"
-                            PormulaAL(1) = Lex.Text
+                            TermA(1) = Lex.Text
                         Case "DenoA"
-                            PormulaAL(2) = Lex.Text
+                            TermA(2) = Lex.Text
                         Case "CoB"
-                            PormulaBL(0) = Lex.Text + "&"
+                            TermB(0) = Lex.Text + "&"
                         Case "NumeB"
-                            PormulaBL(1) = Lex.Text
+                            TermB(1) = Lex.Text
                         Case "DenoB"
-                            PormulaBL(2) = Lex.Text
+                            TermB(2) = Lex.Text
                     End Select
                 Next
                 Dim AddSubs As String = ""
@@ -674,33 +674,33 @@ Public Class FormStage
                 '式を作る
                 Dim FWLeft As Func(Of String, String) = Function(pNum As String) If(pNum = "&", "", pNum)
                 ' A term with only a whole-number cell leaves "&/" behind, which is dropped.
-                AnswerFormula = (FWLeft(PormulaAL(0)) + PormulaAL(1) + "/" + PormulaAL(2) + AddSubs + FWLeft(PormulaBL(0)) + PormulaBL(1) + "/" + PormulaBL(2)).Replace("&/", "")
+                AnswerFormula = (FWLeft(TermA(0)) + TermA(1) + "/" + TermA(2) + AddSubs + FWLeft(TermB(0)) + TermB(1) + "/" + TermB(2)).Replace("&/", "")
 
             Case FractionType.Three 'Co Nume Deno
-                Dim PormulaAL(4) As String
-                Dim PormulaBL(4) As String
-                Dim PormulaCL(4) As String
+                Dim TermA(4) As String
+                Dim TermB(4) As String
+                Dim TermC(4) As String
                 For Each Lex As LabelEx In LblList
 
                     Select Case Lex.Name
                         Case "CoA"
-                            PormulaAL(0) = Lex.Text + "&"
+                            TermA(0) = Lex.Text + "&"
                         Case "NumeA"
-                            PormulaAL(1) = Lex.Text
+                            TermA(1) = Lex.Text
                         Case "DenoA"
-                            PormulaAL(2) = Lex.Text
+                            TermA(2) = Lex.Text
                         Case "CoB"
-                            PormulaBL(0) = Lex.Text + "&"
+                            TermB(0) = Lex.Text + "&"
                         Case "NumeB"
-                            PormulaBL(1) = Lex.Text
+                            TermB(1) = Lex.Text
                         Case "DenoB"
-                            PormulaBL(2) = Lex.Text
+                            TermB(2) = Lex.Text
                         Case "CoC"
-                            PormulaCL(0) = Lex.Text + "&"
+                            TermC(0) = Lex.Text + "&"
                         Case "NumeC"
-                            PormulaCL(1) = Lex.Text
+                            TermC(1) = Lex.Text
                         Case "DenoC"
-                            PormulaCL(2) = Lex.Text
+                            TermC(2) = Lex.Text
                     End Select
                 Next
                 Dim AddSubs As String = ""
@@ -713,7 +713,7 @@ Public Class FormStage
 
                 '式を作る
                 Dim FWLeft As Func(Of String, String) = Function(pNum As String) If(pNum = "&", "", pNum)
-                AnswerFormula = (FWLeft(PormulaAL(0)) + PormulaAL(1) + "/" + PormulaAL(2) + AddSubs + FWLeft(PormulaBL(0)) + PormulaBL(1) + "/" + PormulaBL(2) + AddSubs + FWLeft(PormulaCL(0)) + PormulaCL(1) + "/" + PormulaCL(2)).Replace("&/", "")
+                AnswerFormula = (FWLeft(TermA(0)) + TermA(1) + "/" + TermA(2) + AddSubs + FWLeft(TermB(0)) + TermB(1) + "/" + TermB(2) + AddSubs + FWLeft(TermC(0)) + TermC(1) + "/" + TermC(2)).Replace("&/", "")
 
         End Select
 
@@ -733,9 +733,9 @@ Public Class FormStage
 
                 ' Making labels transparent lets the mark image set on the question area show
                 ' through them.
-                For Each mdi As Control In PicQuestionArea.Controls
-                    If TypeOf mdi Is Label Then
-                        Dim lbl As Label = mdi
+                For Each Ctrl As Control In PicQuestionArea.Controls
+                    If TypeOf Ctrl Is Label Then
+                        Dim lbl As Label = Ctrl
                         lbl.BackColor = Color.Transparent
                     End If
                 Next
@@ -775,10 +775,10 @@ Public Class FormStage
 
                 '正答率
                 Dim percentResult As Integer = Math.Max(0, 100 * (AnsCount - IncorrectAnsCount) \ AnsCount)
-                Dim Inc As Integer = Math.Max(0, AnsCount - IncorrectAnsCount)
+                Dim CorrectCount As Integer = Math.Max(0, AnsCount - IncorrectAnsCount)
                 Dim ResultWriter As New IO.StreamWriter(Application.StartupPath + "\Parts\result.txt", True, System.Text.Encoding.GetEncoding("shift_jis"))
                 ' One line per finished stage, "stage,correct,rows", appended in Shift_JIS.
-                ResultWriter.WriteLine(NowStage.ToString + "," + Inc.ToString + "," + AnsCount.ToString)
+                ResultWriter.WriteLine(NowStage.ToString + "," + CorrectCount.ToString + "," + AnsCount.ToString)
                 ResultWriter.Close()
 
                 With FormTryOrNot
@@ -1009,11 +1009,11 @@ Public Class FormStage
     Private Sub SetThreeFraction(ByVal Fraction As String, ByVal YL As Integer)
         Dim MarkT As Char
         If Fraction.Contains("+") Then MarkT = "+"c Else MarkT = "－"c
-        Dim Termss As String() = Fraction.Split(New Char() {MarkT})
+        Dim Terms As String() = Fraction.Split(New Char() {MarkT})
 
-        Dim TermA As String = Termss(0)
-        Dim TermB As String = Termss(1)
-        Dim TermC As String = Termss(2)
+        Dim TermA As String = Terms(0)
+        Dim TermB As String = Terms(1)
+        Dim TermC As String = Terms(2)
 
         SetFraction(TermA, YL, "A")
 
@@ -1090,18 +1090,18 @@ Public Class FormStage
         Dim Numerator As String = ""
         Dim Denominator As String = ""
 
-        Dim RmTS(2) As LabelEx
-        For RMI As Integer = 0 To RmTS.Length - 1
-            RmTS(RMI) = New LabelEx
-            Me.Controls.Add(RmTS(RMI))
+        Dim Cells(2) As LabelEx
+        For i As Integer = 0 To Cells.Length - 1
+            Cells(i) = New LabelEx
+            Me.Controls.Add(Cells(i))
 
             ' A control has one parent, so adding it to PicQuestionArea moves it out of the form's
             ' own Controls.
-            PicQuestionArea.Controls.Add(RmTS(RMI))
+            PicQuestionArea.Controls.Add(Cells(i))
         Next
 
-        For Each eachRmt As LabelEx In RmTS
-            With eachRmt
+        For Each EachCell As LabelEx In Cells
+            With EachCell
                 .AutoSize = False
                 .CustomBorderColor = Color.Cyan
                 .TextAlign = ContentAlignment.MiddleCenter
@@ -1113,16 +1113,16 @@ Public Class FormStage
         '初期化終了
 
         If Fraction.Contains("&") AndAlso Fraction.Contains("/") Then
-            Dim Zero As Integer = Fraction.IndexOf("&")
-            Co = Fraction.Substring(0, Zero)
+            Dim Pos As Integer = Fraction.IndexOf("&")
+            Co = Fraction.Substring(0, Pos)
             Fraction = Fraction.Replace(Co + "&", "")
-            Zero = Fraction.IndexOf("/")
-            Numerator = Fraction.Substring(0, Zero)
-            Denominator = Fraction.Substring(Zero + 1)
+            Pos = Fraction.IndexOf("/")
+            Numerator = Fraction.Substring(0, Pos)
+            Denominator = Fraction.Substring(Pos + 1)
         ElseIf Fraction.Contains("&") = False AndAlso Fraction.Contains("/") Then   '&記号なし、/記号あり、帯分数記号なし
-            Dim Zero As Integer = Fraction.IndexOf("/")
-            Numerator = Fraction.Substring(0, Zero)
-            Denominator = Fraction.Substring(Zero + 1)
+            Dim Pos As Integer = Fraction.IndexOf("/")
+            Numerator = Fraction.Substring(0, Pos)
+            Denominator = Fraction.Substring(Pos + 1)
         ElseIf Fraction.Contains("&") = False AndAlso Fraction.Contains("/") = False Then
             Co = Fraction
         End If
@@ -1132,7 +1132,7 @@ Public Class FormStage
         'ラベルのサイズを意識し、X位置のスライド処理を行う
         If Co <> "" AndAlso Numerator.Length = 1 AndAlso Denominator.Length = 1 Then
             '１P
-            With RmTS(0)
+            With Cells(0)
                 .Size = New Size(SmallCellWidth, HS)
                 .Location = New Point(NextXL, YL)
                 .Text = Co
@@ -1140,7 +1140,7 @@ Public Class FormStage
             End With
             ' The whole-number cell overlaps the fraction by 1 px.
             NextXL += SmallCellWidth - 1
-            With RmTS(1)
+            With Cells(1)
                 .Size = New Size(SmallCellWidth, HS)
                 ' The numerator sits 20 px above YL and the denominator 20 px below, so the whole
                 ' number at YL is centred between them.
@@ -1148,7 +1148,7 @@ Public Class FormStage
                 .Text = Numerator
                 .Name = "Nume" + Suffix
             End With
-            With RmTS(2)
+            With Cells(2)
                 .Size = New Size(SmallCellWidth, HS)
                 .Location = New Point(NextXL, YL + (HS \ 2))
                 .Text = Denominator
@@ -1162,20 +1162,20 @@ Public Class FormStage
         WSSlideValue = (WideCellWidth - SmallCellWidth) \ 2 '狭いラベルを広いラベルの丁度真ん中に配置するために
         If Co <> "" AndAlso Numerator.Length = 1 AndAlso Denominator.Length = 2 Then
             '２P
-            With RmTS(0)
+            With Cells(0)
                 .Size = New Size(SmallCellWidth, HS)
                 .Location = New Point(NextXL, YL)
                 .Text = Co
                 .Name = "Co" + Suffix
             End With
             NextXL += SmallCellWidth - 1
-            With RmTS(1)
+            With Cells(1)
                 .Size = New Size(SmallCellWidth, HS)
                 .Location = New Point(NextXL + WSSlideValue, YL - (HS \ 2))
                 .Text = Numerator
                 .Name = "Nume" + Suffix
             End With
-            With RmTS(2)
+            With Cells(2)
                 .Size = New Size(WideCellWidth, HS)
                 .Location = New Point(NextXL, YL + (HS \ 2))
                 .Text = Denominator
@@ -1186,20 +1186,20 @@ Public Class FormStage
 
         If Co <> "" AndAlso Numerator.Length = 2 AndAlso Denominator.Length = 1 Then
             '２P
-            With RmTS(0)
+            With Cells(0)
                 .Size = New Size(SmallCellWidth, HS)
                 .Location = New Point(NextXL, YL)
                 .Text = Co
                 .Name = "Co" + Suffix
             End With
             NextXL += SmallCellWidth - 1
-            With RmTS(1)
+            With Cells(1)
                 .Size = New Size(WideCellWidth, HS)
                 .Location = New Point(NextXL, YL - (HS \ 2))
                 .Text = Numerator
                 .Name = "Nume" + Suffix
             End With
-            With RmTS(2)
+            With Cells(2)
                 .Size = New Size(SmallCellWidth, HS)
                 .Location = New Point(NextXL + WSSlideValue, YL + (HS \ 2))
                 .Text = Denominator
@@ -1210,20 +1210,20 @@ Public Class FormStage
 
         If Co <> "" AndAlso Numerator.Length = 2 AndAlso Denominator.Length = 2 Then
             '4P
-            With RmTS(0)
+            With Cells(0)
                 .Size = New Size(SmallCellWidth, HS)
                 .Location = New Point(NextXL, YL)
                 .Text = Co
                 .Name = "Co" + Suffix
             End With
             NextXL += SmallCellWidth - 1
-            With RmTS(1)
+            With Cells(1)
                 .Size = New Size(WideCellWidth, HS)
                 .Location = New Point(NextXL, YL - (HS \ 2))
                 .Text = Numerator
                 .Name = "Nume" + Suffix
             End With
-            With RmTS(2)
+            With Cells(2)
                 .Size = New Size(WideCellWidth, HS)
                 .Location = New Point(NextXL, YL + (HS \ 2))
                 .Text = Denominator
@@ -1234,13 +1234,13 @@ Public Class FormStage
 
         If Co = "" AndAlso Numerator.Length = 1 AndAlso Denominator.Length = 1 Then
             'は行送りP
-            With RmTS(1)
+            With Cells(1)
                 .Size = New Size(SmallCellWidth, HS)
                 .Location = New Point(NextXL, YL - (HS \ 2))
                 .Text = Numerator
                 .Name = "Nume" + Suffix
             End With
-            With RmTS(2)
+            With Cells(2)
                 .Size = New Size(SmallCellWidth, HS)
                 .Location = New Point(NextXL, YL + (HS \ 2))
                 .Text = Denominator
@@ -1251,13 +1251,13 @@ Public Class FormStage
 
         If Co = "" AndAlso Numerator.Length = 1 AndAlso Denominator.Length = 2 Then
             'は行送りP
-            With RmTS(1)
+            With Cells(1)
                 .Size = New Size(SmallCellWidth, HS)
                 .Location = New Point(NextXL + WSSlideValue, YL - (HS \ 2))
                 .Text = Numerator
                 .Name = "Nume" + Suffix
             End With
-            With RmTS(2)
+            With Cells(2)
                 .Size = New Size(WideCellWidth, HS)
                 .Location = New Point(NextXL, YL + (HS \ 2))
                 .Text = Denominator
@@ -1270,13 +1270,13 @@ Public Class FormStage
         If Co = "" AndAlso Numerator.Length = 1 AndAlso Denominator.Length = 3 Then
             WSSlideValue = (TripleCellWidth - SmallCellWidth) \ 2
             'は行送りP
-            With RmTS(1)
+            With Cells(1)
                 .Size = New Size(SmallCellWidth, HS)
                 .Location = New Point(NextXL + WSSlideValue, YL - (HS \ 2))
                 .Text = Numerator
                 .Name = "Nume" + Suffix
             End With
-            With RmTS(2)
+            With Cells(2)
                 .Size = New Size(TripleCellWidth, HS)
                 .Location = New Point(NextXL, YL + (HS \ 2))
                 .Text = Denominator
@@ -1289,13 +1289,13 @@ Public Class FormStage
 
         If Co = "" AndAlso Numerator.Length = 2 AndAlso Denominator.Length = 1 Then
             '２P
-            With RmTS(1)
+            With Cells(1)
                 .Size = New Size(WideCellWidth, HS)
                 .Location = New Point(NextXL, YL - (HS \ 2))
                 .Text = Numerator
                 .Name = "Nume" + Suffix
             End With
-            With RmTS(2)
+            With Cells(2)
                 .Size = New Size(SmallCellWidth, HS)
                 .Location = New Point(NextXL + WSSlideValue, YL + (HS \ 2))
                 .Text = Denominator
@@ -1306,13 +1306,13 @@ Public Class FormStage
 
         If Co = "" AndAlso Numerator.Length = 2 AndAlso Denominator.Length = 2 Then
             'は行送りP
-            With RmTS(1)
+            With Cells(1)
                 .Size = New Size(WideCellWidth, HS)
                 .Location = New Point(NextXL, YL - (HS \ 2))
                 .Text = Numerator
                 .Name = "Nume" + Suffix
             End With
-            With RmTS(2)
+            With Cells(2)
                 .Size = New Size(WideCellWidth, HS)
                 .Location = New Point(NextXL, YL + (HS \ 2))
                 .Text = Denominator
@@ -1325,13 +1325,13 @@ Public Class FormStage
         If Co = "" AndAlso Numerator.Length = 2 AndAlso Denominator.Length = 3 Then
             WSSlideValue = (TripleCellWidth - WideCellWidth) \ 2
             'は行送りP
-            With RmTS(1)
+            With Cells(1)
                 .Size = New Size(WideCellWidth, HS)
                 .Location = New Point(NextXL + WSSlideValue, YL - (HS \ 2))
                 .Text = Numerator
                 .Name = "Nume" + Suffix
             End With
-            With RmTS(2)
+            With Cells(2)
                 .Size = New Size(TripleCellWidth, HS)
                 .Location = New Point(NextXL, YL + (HS \ 2))
                 .Text = Denominator
@@ -1343,13 +1343,13 @@ Public Class FormStage
         If Co = "" AndAlso Numerator.Length = 3 AndAlso Denominator.Length = 1 Then
             WSSlideValue = (TripleCellWidth - SmallCellWidth) \ 2
             'は行送りP
-            With RmTS(1)
+            With Cells(1)
                 .Size = New Size(TripleCellWidth, HS)
                 .Location = New Point(NextXL, YL - (HS \ 2))
                 .Text = Numerator
                 .Name = "Nume" + Suffix
             End With
-            With RmTS(2)
+            With Cells(2)
                 .Size = New Size(SmallCellWidth, HS)
                 .Location = New Point(NextXL + WSSlideValue, YL + (HS \ 2))
                 .Text = Denominator
@@ -1362,13 +1362,13 @@ Public Class FormStage
         If Co = "" AndAlso Numerator.Length = 3 AndAlso Denominator.Length = 2 Then
             WSSlideValue = (TripleCellWidth - WideCellWidth) \ 2
             'は行送りP
-            With RmTS(1)
+            With Cells(1)
                 .Size = New Size(TripleCellWidth, HS)
                 .Location = New Point(NextXL, YL - (HS \ 2))
                 .Text = Numerator
                 .Name = "Nume" + Suffix
             End With
-            With RmTS(2)
+            With Cells(2)
                 .Size = New Size(WideCellWidth, HS)
                 .Location = New Point(NextXL + WSSlideValue, YL + (HS \ 2))
                 .Text = Denominator
@@ -1379,13 +1379,13 @@ Public Class FormStage
 
         If Co = "" AndAlso Numerator.Length = 3 AndAlso Denominator.Length = 3 Then
             'は行送りP
-            With RmTS(1)
+            With Cells(1)
                 .Size = New Size(TripleCellWidth, HS)
                 .Location = New Point(NextXL, YL - (HS \ 2))
                 .Text = Numerator
                 .Name = "Nume" + Suffix
             End With
-            With RmTS(2)
+            With Cells(2)
                 .Size = New Size(TripleCellWidth, HS)
                 .Location = New Point(NextXL, YL + (HS \ 2))
                 .Text = Denominator
@@ -1396,7 +1396,7 @@ Public Class FormStage
 
         If Co <> "" AndAlso Numerator = "" AndAlso Denominator = "" Then
             '整数のみ
-            With RmTS(0)
+            With Cells(0)
                 If Co.Length = 1 Then
                     .Size = New Size(SmallCellWidth, HS)
                 Else
@@ -1424,7 +1424,7 @@ Public Class FormStage
                 .Height = 2
                 .BorderStyle = BorderStyle.FixedSingle
                 .BackColor = Color.Black
-                .Location = New Point(RmTS(2).Location.X, RmTS(2).Location.Y - 1)
+                .Location = New Point(Cells(2).Location.X, Cells(2).Location.Y - 1)
                 .BringToFront()
                 .Tag = "Line"
             End With
@@ -1438,7 +1438,7 @@ Public Class FormStage
                 .Width = TripleCellWidth - 1
                 .Height = 2
                 .BorderStyle = BorderStyle.FixedSingle
-                .Location = New Point(RmTS(1).Location.X, RmTS(1).Location.Y + HS - 1)
+                .Location = New Point(Cells(1).Location.X, Cells(1).Location.Y + HS - 1)
             End With
             LineLabel.BackColor = Color.Black
             LineLabel.BringToFront()
@@ -1452,7 +1452,7 @@ Public Class FormStage
                 .Height = 2
                 .BorderStyle = BorderStyle.FixedSingle
                 .BackColor = Color.Black
-                .Location = New Point(RmTS(2).Location.X, RmTS(2).Location.Y - 1)     '付加
+                .Location = New Point(Cells(2).Location.X, Cells(2).Location.Y - 1)     '付加
                 .BringToFront()
                 .Tag = "Line"
             End With
@@ -1464,7 +1464,7 @@ Public Class FormStage
                 .Width = TripleCellWidth - 1
                 .Height = 2
                 .BorderStyle = BorderStyle.FixedSingle
-                .Location = New Point(RmTS(1).Location.X, RmTS(1).Location.Y + HS - 1)
+                .Location = New Point(Cells(1).Location.X, Cells(1).Location.Y + HS - 1)
                 .BackColor = Color.Black
                 .BringToFront()
                 .Tag = "Line"
@@ -1477,7 +1477,7 @@ Public Class FormStage
                 .Width = WideCellWidth - 1
                 .Height = 2
                 .BorderStyle = BorderStyle.FixedSingle
-                .Location = New Point(RmTS(1).Location.X, RmTS(1).Location.Y + HS - 1)
+                .Location = New Point(Cells(1).Location.X, Cells(1).Location.Y + HS - 1)
                 .BackColor = Color.Black
                 .BringToFront()
                 .Tag = "Line"
@@ -1489,7 +1489,7 @@ Public Class FormStage
                 .Width = SmallCellWidth - 1
                 .Height = 2
                 .BorderStyle = BorderStyle.FixedSingle
-                .Location = New Point(RmTS(1).Location.X, RmTS(1).Location.Y + HS - 1)
+                .Location = New Point(Cells(1).Location.X, Cells(1).Location.Y + HS - 1)
                 .BackColor = Color.Black
                 .BringToFront()
                 .Tag = "Line"
@@ -1504,9 +1504,9 @@ Public Class FormStage
 
         ' Cells left empty by the layout are removed. Callers that want blank input cells must
         ' clear the text only after this point.
-        For Each grd As LabelEx In RmTS
+        For Each Cell As LabelEx In Cells
             '使わなかったラベルExを削除する
-            If grd.Text = "" Then grd.Dispose()
+            If Cell.Text = "" Then Cell.Dispose()
         Next
 
     End Sub
