@@ -455,9 +455,9 @@ Public Class FormStage
         Dim Formula As String = Question(QNmbr - 1)
         Select Case NowStage
             Case 1 To 6
-                ' Stages 1 to 6 always pass 1, which equals CalcType.ImproperFraction. Only stages
-                ' 7 and 8 follow SelectedCalcType.
-                Dim HNC As New HowToCalc(Formula, 1)
+                ' Stages 1 to 6 always work with improper fractions. Only stages 7 and 8 follow
+                ' SelectedCalcType.
+                Dim HNC As New HowToCalc(Formula, CalcType.ImproperFraction)
                 Advice = HNC.ResultAdvice
                 RightAnswer = HNC.ResultRightAnswer
             Case 7, 8
@@ -839,7 +839,6 @@ Public Class FormStage
         '縦スクロール量だけ描画位置をずらす
         If OY < 0 Then e.Graphics.TranslateTransform(0, OY)
 
-        Dim RowList As List(Of String) = AdvicePaintData
         Dim XL As Single = 10
 
         e.Graphics.Clear(SystemColors.Window)
@@ -848,21 +847,20 @@ Public Class FormStage
         ' Paint-data coordinates are scaled by 1.2 at font size 12. A cell at x=50 is drawn at 10
         ' + 60 = 70.
         Dim SF As Single = FS / 10  'fontサイズ変更への対応２　Fontが大きくなるにつれて縦幅も必然増える
-        Dim NFnt As New Font("メイリオ", FS)
-        For Each NewObj As String In RowList
+        Dim PaintFont As New Font("メイリオ", FS)
+        For Each Entry As String In AdvicePaintData
 
             ' Each entry splits on "#" into cells, and each cell on "@". Field 0 is the text, 2
             ' the colour marker, and 3 and 4 the x and y. Field 1 is not read here.
-            Dim CList As String() = NewObj.Split("#")
-            For Each NewObj2 As String In CList
+            Dim CList As String() = Entry.Split("#")
+            For Each CellData As String In CList
 
-                Dim ValueChart2 As String() = NewObj2.Split("@")
+                Dim Fields As String() = CellData.Split("@")
 
-                Dim DText As String = ValueChart2(0)
-                Dim pFnt As System.Drawing.Font = NFnt
+                Dim DText As String = Fields(0)
                 ' An unrecognised colour marker keeps the default black brush.
                 Dim BrushColor As Brush = Brushes.Black
-                Select Case ValueChart2(2)
+                Select Case Fields(2)
                     Case Blk
                         BrushColor = Brushes.Black
                     Case Gry
@@ -877,17 +875,17 @@ Public Class FormStage
                         BrushColor = Brushes.Yellow     '黄
                 End Select
 
-                Dim Lt As Single = XL + ValueChart2(3) * SF
-                Dim Tp As Single = ValueChart2(4) * SF
+                Dim Lt As Single = XL + Fields(3) * SF
+                Dim Tp As Single = Fields(4) * SF
 
                 e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
 
-                e.Graphics.DrawString(DText, pFnt, BrushColor, Lt, Tp)
+                e.Graphics.DrawString(DText, PaintFont, BrushColor, Lt, Tp)
             Next
 
 
         Next
-        NFnt.Dispose()
+        PaintFont.Dispose()
 
     End Sub
     Private Function GetWorldHeight(ByVal Data As List(Of String)) As Single
