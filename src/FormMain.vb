@@ -3,11 +3,7 @@ Imports System.IO
 Public Class FormMain
     Const StageCount As Integer = 8
     Public NowStage As Integer
-    ''' <summary>
-    ''' Only indexes 0 to 7 are created; every loop over Lbl stops at Length - 2, so index 8 stays
-    ''' Nothing.
-    ''' </summary>
-    Dim Lbl(StageCount) As Label
+    Dim Lbl(StageCount - 1) As Label
     Dim LblChallengeCount(StageCount - 1) As Label
     Dim GBox As GroupBox
     Public ChallengeTimes(StageCount - 1) As Integer
@@ -43,7 +39,7 @@ Public Class FormMain
                         "７．帯分数のたし算",
                         "８．帯分数のひき算"}
         'Labelのインスタンス化
-        For i = 0 To Lbl.Length - 2
+        For i = 0 To Lbl.Length - 1
             Lbl(i) = New Label
             With Lbl(i)
                 .Parent = GBox
@@ -70,7 +66,7 @@ Public Class FormMain
             End With
         Next
         'GBoxのサイズ
-        GBox.Size = New Size(25 + Lbl(0).Width + 25, (Lbl(1).Location.Y - Lbl(0).Location.Y) * 8 + 75)
+        GBox.Size = New Size(25 + Lbl(0).Width + 25, (Lbl(1).Location.Y - Lbl(0).Location.Y) * StageCount + 75)
         'メイン画面のサイズ
         ClientSize = New Size(25 + GBox.Width + 25, GBox.Location.Y + GBox.Height + 25)
         'サイズ変更不可
@@ -79,13 +75,13 @@ Public Class FormMain
         ' With 40 px rows that is 390 x 395 for the group box and a 440 x 470 client area.
         MaximumSize = Size
         'Labelに関する処理
-        For i = 0 To Lbl.Length - 2
+        For i = 0 To Lbl.Length - 1
             AddHandler Lbl(i).MouseEnter, AddressOf Label_MouseEnter
         Next
-        For i = 0 To Lbl.Length - 2
+        For i = 0 To Lbl.Length - 1
             AddHandler Lbl(i).MouseLeave, AddressOf Label_MouseLeave
         Next
-        For i = 0 To Lbl.Length - 2
+        For i = 0 To Lbl.Length - 1
             AddHandler Lbl(i).Click, AddressOf StageClick
         Next
         '設定
@@ -112,15 +108,13 @@ Public Class FormMain
             SRead.Close()
             '読み込んだデータをStageNameとChallengeTimesに入れる
             Dim StageName As New List(Of String)
-            ' This local list hides the field of the same name, so the field is reached only
-            ' through Me. below.
-            Dim ChallengeTimes As New List(Of Integer)
+            Dim Counts As New List(Of Integer)
             For Each line As String In ReadTxt
                 Dim strAry As String() = line.Split(","c)
                 StageName.Add(strAry(0))
                 ' The count text is converted to Integer implicitly. A line with no comma or with
                 ' a non-numeric count throws here.
-                ChallengeTimes.Add(strAry(1))
+                Counts.Add(strAry(1))
             Next
             '成績格納
             Dim Order As Integer
@@ -129,7 +123,7 @@ Public Class FormMain
                 ' line's position in the file, not by its number text. A duplicate name never
                 ' fills its own later slot, and more than eight lines would index past the array.
                 Order = Array.IndexOf(StageName.ToArray, Stage)
-                Me.ChallengeTimes(Order) = ChallengeTimes(Order)
+                ChallengeTimes(Order) = Counts(Order)
             Next
             'ChallengeTimesの●を表示する
             ChallengeTimesMark()
@@ -321,7 +315,7 @@ Public Class FormMain
 #Region "ヘルプHT"
 #Region "操作説明M"
     Private Sub 操作説明MTSMI_Click(sender As Object, e As EventArgs) Handles 操作説明MTSMI.Click
-        Dim MybrowserHtm = Process.Start(Application.StartupPath & "\Parts\操作説明書\index.html")
+        Process.Start(Application.StartupPath & "\Parts\操作説明書\index.html")
     End Sub
 #End Region
 #Region "バージョン情報A"
