@@ -42,7 +42,7 @@ Public Class HowToCalc
     Private Sub Calc(ByVal Formula As String)
         ' Whole-part prefix for a mixed number, for example 2 gives "2&". Zero gives "", so 0&3/6
         ' is written as 3/6.
-        Dim GetIntDeno As Func(Of Integer, String) =
+        Dim WholePrefix As Func(Of Integer, String) =
         Function(ByVal i As Integer) As String
             If i = 0 Then
                 Return ""
@@ -80,7 +80,7 @@ Public Class HowToCalc
             Dim Nume3 As Integer = s(0)
             Dim Deno3 As Integer = s(1)
             '
-            If CStr(Ope) = "+" Then
+            If Ope = "+" Then
                 Advice.Add("３つの分数を通分します。" & vbCr &
                            "1/2+2/3+1/4=6/ó12ð+8/ó12ð+3/ó12")
             Else
@@ -91,9 +91,9 @@ Public Class HowToCalc
             Dim Deno As Integer = LCM(Deno1, Deno2)
             Deno = LCM(Deno, Deno3)
             '
-            Nume1 = CInt(Nume1 * Deno) \ Deno1
-            Nume2 = CInt(Nume2 * Deno) \ Deno2
-            Nume3 = CInt(Nume3 * Deno) \ Deno3
+            Nume1 = (Nume1 * Deno) \ Deno1
+            Nume2 = (Nume2 * Deno) \ Deno2
+            Nume3 = (Nume3 * Deno) \ Deno3
             Formula = CStr(Nume1) & "/" & CStr(Deno) & CStr(Ope) & CStr(Nume2) &
                       "/" & CStr(Deno) & CStr(Ope) & CStr(Nume3) & "/" & CStr(Deno)
             RightAnswer.Add(Formula)
@@ -147,7 +147,7 @@ Public Class HowToCalc
             '【带分数混合运算】
             If SelectedCalcType = CalcType.MixedFraction Then
 
-                If CStr(Ope) = "+" Then
+                If Ope = "+" Then
                     Advice.Add("分数の部分を通分します。" & vbCr &
                                "1&ô1/2ð+2&ó1/3ð=1&ô3/6ð+2&ó2/6")
                 Else
@@ -157,10 +157,10 @@ Public Class HowToCalc
 
                 Dim Deno As Integer = LCM(Deno1, Deno2)
                 '通分する
-                Nume1 = CInt(Nume1 * Deno) \ Deno1
-                Nume2 = CInt(Nume2 * Deno) \ Deno2
-                Formula = GetIntDeno(Intg1) & CStr(Nume1) & "/" & CStr(Deno) & CStr(Ope) &
-                          GetIntDeno(Intg2) & CStr(Nume2) & "/" & CStr(Deno)
+                Nume1 = (Nume1 * Deno) \ Deno1
+                Nume2 = (Nume2 * Deno) \ Deno2
+                Formula = WholePrefix(Intg1) & CStr(Nume1) & "/" & CStr(Deno) & CStr(Ope) &
+                          WholePrefix(Intg2) & CStr(Nume2) & "/" & CStr(Deno)
                 RightAnswer.Add(Formula)
                 Dim Nume As Integer
                 Dim Intg As Integer
@@ -181,7 +181,7 @@ Public Class HowToCalc
                         Intg = Intg1 - Intg2
                         Nume = Nume1 - Nume2
                         ' Equal fraction parts leave the whole number alone, e.g. 3&2/6－1&2/6 = 2.
-                        Formula = If(Nume = 0, CStr(Intg), GetIntDeno(Intg) & CStr(Nume) & "/" & CStr(Deno))
+                        Formula = If(Nume = 0, CStr(Intg), WholePrefix(Intg) & CStr(Nume) & "/" & CStr(Deno))
                         RightAnswer.Add(Formula)
 
                     Else
@@ -192,15 +192,15 @@ Public Class HowToCalc
                         ' 2&8/6.
                         Intg1 = Intg1 - 1
                         Nume1 = Nume1 + Deno
-                        Formula = GetIntDeno(Intg1) & CStr(Nume1) & "/" & CStr(Deno) & CStr(Ope) & _
-                                  GetIntDeno(Intg2) & CStr(Nume2) & "/" & CStr(Deno)
+                        Formula = WholePrefix(Intg1) & CStr(Nume1) & "/" & CStr(Deno) & CStr(Ope) & _
+                                  WholePrefix(Intg2) & CStr(Nume2) & "/" & CStr(Deno)
                         RightAnswer.Add(Formula)
 
                         Advice.Add("整数の差、分子の差をそれぞれ計算します。" & vbCr &
                                    "ô2ð&ó8ð/6-ô1ð&ó3ð/6=ô1ð&ó5ð/6")
                         Intg = Intg1 - Intg2
                         Nume = Nume1 - Nume2
-                        Formula = GetIntDeno(Intg) & CStr(Nume) & "/" & CStr(Deno)
+                        Formula = WholePrefix(Intg) & CStr(Nume) & "/" & CStr(Deno)
                         RightAnswer.Add(Formula)
 
                     End If
@@ -223,7 +223,7 @@ Public Class HowToCalc
                 '仮分数に直す
                 '【仮分数運算】の場合
             ElseIf SelectedCalcType = CalcType.ImproperFraction Then
-                If CStr(Ope) = "+" Then
+                If Ope = "+" Then
                     Advice.Add("帯分数を仮分数に直します。" & vbCr &
                                "ò3&1/2ð+ó1&1/3ð=ò7/2ð+ó4/3")
                 Else
@@ -245,8 +245,8 @@ Public Class HowToCalc
                 ' applies.
                 Dim Deno As Integer = LCM(Deno1, Deno2)
                 '通分する
-                Nume1 = CInt(Nume1 * Deno) \ Deno1
-                Nume2 = CInt(Nume2 * Deno) \ Deno2
+                Nume1 = (Nume1 * Deno) \ Deno1
+                Nume2 = (Nume2 * Deno) \ Deno2
                 Formula = CStr(Nume1) & "/" & CStr(Deno) & CStr(Ope) &
                           CStr(Nume2) & "/" & CStr(Deno)
                 RightAnswer.Add(Formula)
@@ -294,8 +294,8 @@ Public Class HowToCalc
             '
             Dim Deno As Integer = LCM(Deno1, Deno2)
             '通分する
-            Nume1 = CInt(Nume1 * Deno) \ Deno1
-            Nume2 = CInt(Nume2 * Deno) \ Deno2
+            Nume1 = (Nume1 * Deno) \ Deno1
+            Nume2 = (Nume2 * Deno) \ Deno2
             Formula = CStr(Nume1) & "/" & CStr(Deno) & CStr(Ope) &
                       CStr(Nume2) & "/" & CStr(Deno)
             RightAnswer.Add(Formula)
@@ -338,9 +338,9 @@ Public Class HowToCalc
                            "わる)" & vbCr &
                            "10/24=[10ó÷2ð]/[24ó÷2ð]" & vbCr &
                            "?=5/12")
-            Dim Co0 As Integer = GCD(Nume, Deno)
-            Nume = Nume \ Co0
-            Deno = Deno \ Co0
+            Dim Divisor As Integer = GCD(Nume, Deno)
+            Nume = Nume \ Divisor
+            Deno = Deno \ Divisor
             Formula = CStr(Nume) & "/" & CStr(Deno)
             RightAnswer.Add(Formula)
 
@@ -352,9 +352,9 @@ Public Class HowToCalc
                            "2&10/24=2&[10ó÷2ð]/[24ó÷2ð]" & vbCr &
                            "?=2&5/12")
             '
-            Dim Co0 As Integer = GCD(Nume, Deno)
-            Nume = Nume \ Co0
-            Deno = Deno \ Co0
+            Dim Divisor As Integer = GCD(Nume, Deno)
+            Nume = Nume \ Divisor
+            Deno = Deno \ Divisor
             Formula = CStr(Co) & "&" & CStr(Nume) & "/" & CStr(Deno)
             RightAnswer.Add(Formula)
 
@@ -392,8 +392,7 @@ Public Class HowToCalc
                 Common = n
             End If
         Next n
-        GCD = CInt(Common)
-        Return GCD
+        Return Common
     End Function
 
     '====  LCM  = 最小公倍数 =======
@@ -402,8 +401,7 @@ Public Class HowToCalc
         ' The product is formed before dividing, so N1*N2 must fit in Integer. Example:
         ' LCM(4,6)=24\2=12. A zero argument gives 0.
         Common = Math.Abs(N1 * N2 \ GCD(N1, N2))
-        LCM = CInt(Common)
-        Return LCM
+        Return Common
     End Function
 
     Enum CalcType
