@@ -73,23 +73,24 @@ Public Class HCalc
 
     Private Sub Calc(Formula As String)
 
-        ' Drops a zero whole part: DA3(2) is "2&" and DA3(0) is "", so 0&1/6 shows as 1/6.
-        Dim DA3 = Function(co As Integer) As String
+        ' Drops a zero whole part: WholePrefix(2) is "2&" and WholePrefix(0) is "", so 0&1/6 shows as
+        ' 1/6.
+        Dim WholePrefix = Function(co As Integer) As String
 
                       If co = 0 Then Return ""
                       Return CStr(co) & "&"
 
                   End Function
 
-        Dim Alfa As Char
+        Dim Ope As Char
         ' Any "+" makes the whole formula addition. Subtraction must use full-width "－"; otherwise
         ' Split returns one part, no branch below runs and both lists stay empty.
         If Formula.Contains("+") Then
-            Alfa = CChar("+")
+            Ope = "+"c
         Else
-            Alfa = CChar("－")
-        End If  'markImpropar
-        Dim Sbs() As String = Formula.Split(Alfa)
+            Ope = "－"c
+        End If
+        Dim Sbs() As String = Formula.Split(Ope)
 
         ' Three parts means three fractions joined by the same operator.
         If Sbs.Length = 3 Then
@@ -110,7 +111,7 @@ Public Class HCalc
             Dim d3 As Integer = CInt(Sbs(1))
 
             ' ***通分
-            If Alfa = CChar("+") Then
+            If Ope = "+"c Then
 
                 Advice.Add("３つの分数を通分します。" & vbCr &
                            "1/2+2/3+1/4=6/" & Red & "12" & Blk & "+8/" & Red & "12" & Blk & "+3/" & Red & "12")
@@ -130,61 +131,61 @@ Public Class HCalc
             q1 = (q1 * d) \ d1
             q2 = (q2 * d) \ d2
             q3 = (q3 * d) \ d3
-            Formula = CStr(q1) & "/" & d & Alfa & CStr(q2) & "/" & d & Alfa & CStr(q3) & "/" & d 'markImpropar
+            Formula = CStr(q1) & "/" & d & Ope & CStr(q2) & "/" & d & Ope & CStr(q3) & "/" & d
 
             RightAnswer.Add(Formula)
 
             ' ***異分母分数から同分母分数へ
 
-            Dim Sikino1 As Integer
-            If Alfa = CChar("+") Then
+            Dim Nume As Integer
+            If Ope = "+"c Then
 
                 Advice.Add("分子は、３つの分子の和(たし算の結果)、" & vbCr &
                            "分母は共通の分母になります。" & vbCr &
                            Blu & "2" & Blk & "/" & Grn & "8" & Blk & "+" & Blu & "3" & Blk & "/" & Grn & "8" & Blk & "+" & Blu & "4" & Blk & "/" & Grn & "8" & Blk & "=" & Blu & "9" & Blk & "/" & Grn & "8")
 
-                Sikino1 = q1 + q2 + q3
+                Nume = q1 + q2 + q3
             Else
                 Advice.Add("分子は、３つの分子の差(ひき算の結果)、" & vbCr &
                            "分母は共通の分母になります。" & vbCr &
                            Blu & "10" & Blk & "/" & Grn & "12" & Blk & "-" & Blu & "4" & Blk & "/" & Grn & "12" & Blk & "-" & Blu & "3" & Blk & "/" & Grn & "12" & Blk & "=" & Blu & "3" & Blk & "/" & Grn & "12")
-                Sikino1 = q1 - q2 - q3
+                Nume = q1 - q2 - q3
             End If
 
-            Formula = CStr(Sikino1) & "/" & CStr(d)
+            Formula = CStr(Nume) & "/" & CStr(d)
 
             RightAnswer.Add(Formula)
 
             ' A zero numerator gives a GCD of d and reduces to 0/1. A numerator equal to d reduces
             ' to 1/1. GCD uses absolute values, so a negative difference reduces too.
-            If GCD(Sikino1, d) <> 1 Then
+            If GCD(Nume, d) <> 1 Then
 
                 CanReduct = True
                 Advice.Add("約分します。(分子、分母を共通な約数でわる)" & vbCr &
                            "10/24=[10" & Red & "÷2" & Blk & "]/[24" & Red & "÷2" & Blk & "]" & vbCr &
                            EqSp & "=5/12")
 
-                Dim cd = GCD(Sikino1, d)
-                Sikino1 = Sikino1 \ cd
+                Dim cd = GCD(Nume, d)
+                Nume = Nume \ cd
                 d = d \ cd
 
-                Formula = CStr(Sikino1) & "/" & CStr(d)
+                Formula = CStr(Nume) & "/" & CStr(d)
                 RightAnswer.Add(Formula)
 
             End If
 
             ' The test is strict, so a 1/1 left by reducing stays a fraction, and a negative
             ' difference stays improper.
-            If Sikino1 > d Then       '帯分数を作る分子が分母より大きい時
+            If Nume > d Then       '帯分数を作る分子が分母より大きい時
 
                 Advice.Add("帯分数に直します。" & vbCr &
                            "11/8=1&3/8")
 
-                Dim syousuubunn = Sikino1 \ d
+                Dim Whole = Nume \ d
 
-                Sikino1 = Sikino1 Mod d
+                Nume = Nume Mod d
 
-                Formula = CStr(syousuubunn) & "&" & CStr(Sikino1) & "/" & CStr(d)
+                Formula = CStr(Whole) & "&" & CStr(Nume) & "/" & CStr(d)
 
                 RightAnswer.Add(Formula)
 
@@ -225,12 +226,12 @@ Public Class HCalc
             Dim d2 As Integer = CInt(Sbs(1))
 
             ' ***帯分数を仮分数に
-            Dim Sbs1, Sbs2, Sbs3 As Integer
+            Dim Intg, Nume, ImproperNume As Integer
             Dim d As Integer
 
             If SelectedCalcType = CalcType.MixedFraction Then
 
-                If Alfa = CChar("+") Then
+                If Ope = "+"c Then
                     Advice.Add("分数の部分を通分します。" & vbCr &
                                "1&" & Grn & "1/2" & Blk & "+1&" & Red & "1/3" & Blk & "=1&" & Grn & "3/6" & Blk & "+1&" & Red & "2/6")
 
@@ -244,15 +245,15 @@ Public Class HCalc
                 d = LCM(d1, d2)
                 q1 = q1 * d \ d1
                 q2 = q2 * d \ d2
-                Formula = CStr(s1) & "&" & q1 & "/" & d & Alfa & CStr(s2) & "&" & q2 & "/" & d 'markImpropar
+                Formula = CStr(s1) & "&" & q1 & "/" & d & Ope & CStr(s2) & "&" & q2 & "/" & d
                 RightAnswer.Add(Formula)
 
-                If Alfa = CChar("+") Then
+                If Ope = "+"c Then
                     Advice.Add("整数の和、分子の和をそれぞれ計算します。" & vbCr &
                                Blu & "2" & Blk & "&" & Red & "3" & Blk & "/6+" & Blu & "1" & Blk & "&" & Red & "2" & Blk & "/6=" & Blu & "3" & Blk & "&" & Red & "5" & Blk & "/6")
-                    Sbs1 = s1 + s2
-                    Sbs2 = q1 + q2
-                    Formula = DA3(Sbs1) & CStr(Sbs2) & "/" & d
+                    Intg = s1 + s2
+                    Nume = q1 + q2
+                    Formula = WholePrefix(Intg) & CStr(Nume) & "/" & d
 
                 Else
                     ' 分子　計算　一つめ分子＜二つめ分子なら分数部から1を整数部へ
@@ -260,10 +261,10 @@ Public Class HCalc
                         ' その通り
                         Advice.Add("整数の差、分子の差をそれぞれ計算します。" & vbCr &
                                    Blu & "2" & Blk & "&" & Red & "3" & Blk & "/6－" & Blu & "1" & Blk & "&" & Red & "2" & Blk & "/6=" & Blu & "1" & Blk & "&" & Red & "1" & Blk & "/6")
-                        Sbs1 = s1 - s2
-                        Sbs2 = q1 - q2
+                        Intg = s1 - s2
+                        Nume = q1 - q2
                         ' Equal numerators leave the whole number alone, e.g. 3&2/6－1&2/6 = 2.
-                        Formula = If(Sbs2 = 0, CStr(Sbs1), DA3(Sbs1) & CStr(Sbs2) & "/" & CStr(d))
+                        Formula = If(Nume = 0, CStr(Intg), WholePrefix(Intg) & CStr(Nume) & "/" & CStr(d))
 
                     Else
                         ' くりさげ
@@ -274,7 +275,7 @@ Public Class HCalc
                         ' e.g. 3&2/6-1&3/6: s1 = 2 and q1 = 2+6 = 8, giving 2&8/6-1&3/6 = 1&5/6.
                         s1 -= 1
                         q1 += d
-                        Formula = DA3(s1) & CStr(q1) & "/" & CStr(d) & Alfa & CStr(s2) & "&" & CStr(q2) & "/" & CStr(d) 'markImpropar
+                        Formula = WholePrefix(s1) & CStr(q1) & "/" & CStr(d) & Ope & CStr(s2) & "&" & CStr(q2) & "/" & CStr(d)
 
                         ' The borrowing step has its own hint, so it gets its own answer entry
                         ' too.
@@ -282,9 +283,9 @@ Public Class HCalc
 
                         Advice.Add("整数の差、分子の差をそれぞれ計算します。" & vbCr &
                                    Grn & "2" & Blk & "&" & Red & "8" & Blk & "/6-" & Grn & "1" & Blk & "&" & Red & "3" & Blk & "/6=" & Grn & "1" & Blk & "&" & Red & "5" & Blk & "/6")
-                        Sbs1 = s1 - s2
-                        Sbs2 = q1 - q2
-                        Formula = DA3(Sbs1) & CStr(Sbs2) & "/" & CStr(d)
+                        Intg = s1 - s2
+                        Nume = q1 - q2
+                        Formula = WholePrefix(Intg) & CStr(Nume) & "/" & CStr(d)
                     End If
 
                 End If
@@ -293,32 +294,32 @@ Public Class HCalc
 
                 ' Carrying comes before reducing, so the reduce step sees the fractional part
                 ' only. e.g. 1&4/6+1&5/6 = 2&9/6, carry to 3&3/6, reduce to 3&1/2.
-                If Sbs2 >= d Then       '帯分数を作る分子が分母以上の時
+                If Nume >= d Then       '帯分数を作る分子が分母以上の時
 
                     Advice.Add("分子が分母より大きいので、分子を整数部分に" & vbCr &
                                "くりあげます。")
-                    Sbs1 += Sbs2 \ d
-                    Sbs2 = Sbs2 Mod d
+                    Intg += Nume \ d
+                    Nume = Nume Mod d
 
                     ' A numerator equal to the denominator carries whole, e.g. 2&6/6 = 3.
-                    Formula = CStr(Sbs1) & If(Sbs2 = 0, "", "&" & CStr(Sbs2) & "/" & CStr(d))
+                    Formula = CStr(Intg) & If(Nume = 0, "", "&" & CStr(Nume) & "/" & CStr(d))
 
                     RightAnswer.Add(Formula)
 
                 End If
 
-                If Sbs2 <> 0 AndAlso GCD(Sbs2, d) <> 1 Then
+                If Nume <> 0 AndAlso GCD(Nume, d) <> 1 Then
 
                     CanReduct = True
                     Advice.Add("約分します。(分子、分母を共通な約数でわる)" & vbCr &
                                "10/24=[10" & Red & "÷2" & Blk & "]/[24" & Red & "÷2" & Blk & "]" & vbCr &
                                EqSp & "=5/12")
 
-                    Dim cd = GCD(Sbs2, d)
-                    Sbs2 \= cd
+                    Dim cd = GCD(Nume, d)
+                    Nume \= cd
                     d \= cd
 
-                    Formula = DA3(Sbs1) & CStr(Sbs2) & "/" & CStr(d)
+                    Formula = WholePrefix(Intg) & CStr(Nume) & "/" & CStr(d)
 
                     RightAnswer.Add(Formula)
 
@@ -331,7 +332,7 @@ Public Class HCalc
                 ' denominator is found.
                 q1 = q1 + s1 * d1
                 q2 = q2 + s2 * d2
-                Formula = CStr(q1) & "/" & d1 & Alfa & CStr(q2) & "/" & d2 'markImpropar
+                Formula = CStr(q1) & "/" & d1 & Ope & CStr(q2) & "/" & d2
 
                 RightAnswer.Add(Formula)
 
@@ -340,49 +341,49 @@ Public Class HCalc
                 d = LCM(d1, d2)
                 q1 = (q1 * d) \ d1
                 q2 = (q2 * d) \ d2
-                Formula = CStr(q1) & "/" & d & Alfa & CStr(q2) & "/" & d 'markImpropar
+                Formula = CStr(q1) & "/" & d & Ope & CStr(q2) & "/" & d
 
                 RightAnswer.Add(Formula)
 
-                If Alfa = CChar("+") Then
+                If Ope = "+"c Then
                     Advice.Add("分子の和をそれぞれ計算します。")
-                    Sbs3 = q1 + q2
-                    Formula = CStr(Sbs3) & "/" & CStr(d)
+                    ImproperNume = q1 + q2
+                    Formula = CStr(ImproperNume) & "/" & CStr(d)
                 Else
                     Advice.Add("分子の差をそれぞれ計算します。")
-                    Sbs3 = q1 - q2
-                    Formula = CStr(Sbs3) & "/" & CStr(d)
+                    ImproperNume = q1 - q2
+                    Formula = CStr(ImproperNume) & "/" & CStr(d)
                 End If
 
                 RightAnswer.Add(Formula)
 
-                Dim Sbs4 As Integer
+                Dim Whole As Integer
 
                 ' Here reducing comes before the mixed-number step, so the whole part is taken
                 ' from the reduced fraction, e.g. 22/8 becomes 11/4 and then 2&3/4.
-                If GCD(Sbs3, d) <> 1 Then
+                If GCD(ImproperNume, d) <> 1 Then
 
                     CanReduct = True
                     Advice.Add("約分します。(分子、分母を共通な約数でわる)" & vbCr &
                                "10/24=[10" & Red & "÷2" & Blk & "]/[24" & Red & "÷2" & Blk & "]" & vbCr &
                                EqSp & "=5/12")
 
-                    Dim cd = GCD(Sbs3, d)  '{2/3+4/6}
-                    Sbs3 \= cd
+                    Dim cd = GCD(ImproperNume, d)  '{2/3+4/6}
+                    ImproperNume \= cd
                     d \= cd
 
-                    Formula = CStr(Sbs3) & "/" & CStr(d)
+                    Formula = CStr(ImproperNume) & "/" & CStr(d)
 
                     RightAnswer.Add(Formula)
 
                 End If
 
-                If Sbs3 > d Then     ' { 11/8=1&3/8 }  分子 >　分母
+                If ImproperNume > d Then     ' { 11/8=1&3/8 }  分子 >　分母
                     Advice.Add("帯分数に直します。" & vbCr &
                                "11/8=1&3/8")
-                    Sbs4 = Sbs3 \ d
-                    Sbs3 = Sbs3 Mod d
-                    Formula = CStr(Sbs4) & "&" & CStr(Sbs3) & "/" & CStr(d)
+                    Whole = ImproperNume \ d
+                    ImproperNume = ImproperNume Mod d
+                    Formula = CStr(Whole) & "&" & CStr(ImproperNume) & "/" & CStr(d)
                     RightAnswer.Add(Formula)
                 End If
 
@@ -402,86 +403,86 @@ Public Class HCalc
             Dim q2 As Integer = CInt(Sbs(0))
             Dim d2 As Integer = CInt(Sbs(1))
 
-            Dim Shi = "２つの分数を通分します。"
+            Dim AdviceText = "２つの分数を通分します。"
 
             ' The hint example depends on the stage; any stage other than 1 to 4 leaves only the
             ' heading line.
             Select Case FormMain.NowStage
 
                 Case 1
-                    Shi &= vbCr & "6/" & Red & "7" & Blk & "+1/" & Red & "5" & Blk & "=30/" & Red & "35" & Blk & "+7/" & Red & "35"
+                    AdviceText &= vbCr & "6/" & Red & "7" & Blk & "+1/" & Red & "5" & Blk & "=30/" & Red & "35" & Blk & "+7/" & Red & "35"
 
                 Case 2
-                    Shi &= vbCr & "3/" & Blu & "5" & Blk & "－1/" & Blu & "3" & Blk & "=9/" & Blu & "15" & Blk & "－5/" & Blu & "15"
+                    AdviceText &= vbCr & "3/" & Blu & "5" & Blk & "－1/" & Blu & "3" & Blk & "=9/" & Blu & "15" & Blk & "－5/" & Blu & "15"
 
                 Case 3
-                    Shi &= vbCr & "3/" & Red & "4" & Blk & "+1/" & Red & "2" & Blk & "=3/" & Red & "4" & Blk & "+2/" & Red & "4"
+                    AdviceText &= vbCr & "3/" & Red & "4" & Blk & "+1/" & Red & "2" & Blk & "=3/" & Red & "4" & Blk & "+2/" & Red & "4"
 
                 Case 4
-                    Shi &= vbCr & "3/" & Blu & "4" & Blk & "－3/" & Blu & "8" & Blk & "=6/" & Blu & "8" & Blk & "－3/" & Blu & "8"
+                    AdviceText &= vbCr & "3/" & Blu & "4" & Blk & "－3/" & Blu & "8" & Blk & "=6/" & Blu & "8" & Blk & "－3/" & Blu & "8"
 
             End Select
-            Advice.Add(Shi)
+            Advice.Add(AdviceText)
 
             ' ***通分
             Dim d = LCM(d1, d2)
             q1 = (q1 * d) \ d1
             q2 = (q2 * d) \ d2
 
-            Formula = CStr(q1) & "/" & d & Alfa & CStr(q2) & "/" & d  'markImpropar
+            Formula = CStr(q1) & "/" & d & Ope & CStr(q2) & "/" & d
 
             RightAnswer.Add(Formula)
 
             ' ***異分母分数から同分母分数へ
 
-            Dim Sikino1 As Integer
-            If Alfa = CChar("+") Then
+            Dim Nume As Integer
+            If Ope = "+"c Then
 
                 Advice.Add("分子は、２つの分子の和、" & vbCr &
                            "分母は共通の分母になります。" & vbCr &
                            Red & "6" & Blk & "/" & Blu & "8" & Blk & "+" & Red & "4" & Blk & "/" & Blu & "8" & Blk & "=" & Red & "10" & Blk & "/" & Blu & "8")
 
-                Sikino1 = q1 + q2
+                Nume = q1 + q2
             Else
                 Advice.Add("分子は、２つの分子の差、" & vbCr &
                            "分母は共通の分母になります。" & vbCr &
                            Red & "9" & Blk & "/" & Blu & "15" & Blk & "－" & Red & "5" & Blk & "/" & Blu & "15" & Blk & "=" & Red & "4" & Blk & "/" & Blu & "15")
 
-                Sikino1 = q1 - q2
+                Nume = q1 - q2
             End If
 
-            Formula = CStr(Sikino1) & "/" & CStr(d) 'markImpropar
+            Formula = CStr(Nume) & "/" & CStr(d)
 
             RightAnswer.Add(Formula)
 
 
-            Dim syousuubunn As Integer
-            If GCD(Sikino1, d) <> 1 Then
+            Dim Whole As Integer
+            If GCD(Nume, d) <> 1 Then
 
                 CanReduct = True
                 Advice.Add("約分します。(分子、分母を共通な約数でわる)" & vbCr &
                            "10/24=[10" & Red & "÷2" & Blk & "]/[24" & Red & "÷2" & Blk & "]" & vbCr &
-                           EqSp & "=5/12")  'markImpropar
+                           EqSp & "=5/12")
 
-                Dim cd = GCD(Sikino1, d)
-                Sikino1 = Sikino1 \ cd
+                Dim cd = GCD(Nume, d)
+                Nume = Nume \ cd
                 d = d \ cd
 
-                Formula = CStr(Sikino1) & "/" & CStr(d) 'markImpropar
+                Formula = CStr(Nume) & "/" & CStr(d)
                 RightAnswer.Add(Formula)
 
             End If
 
-            If Sikino1 > d Then ' { 11/8=1&3/8 }  分子 > 分母
+            If Nume > d Then ' { 11/8=1&3/8 }  分子 > 分母
 
                 Advice.Add("帯分数に直します。" & vbCr &
                            "11/8=1&3/8")
 
-                syousuubunn = Sikino1 \ d
+                Whole = Nume \ d
 
-                Sikino1 = Sikino1 Mod d
+                Nume = Nume Mod d
 
-                Formula = CStr(syousuubunn) & "&" & CStr(Sikino1) & "/" & CStr(d)
+                Formula = CStr(Whole) & "&" & CStr(Nume) & "/" & CStr(d)
 
                 RightAnswer.Add(Formula)
 
