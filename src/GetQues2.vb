@@ -49,7 +49,7 @@ Public Class GetQues2
 
             Loop
 
-            Dim minusCheckN = a * d - c * b  'markImpropar
+            Dim minusCheckN = a * d - c * b
 
             ' The swap puts the larger fraction first, e.g. 1/3-3/4 gives 1*4-3*3 = -5 and becomes
             ' 3/4-1/3. The difference is never zero, because reduced fractions with different
@@ -68,7 +68,7 @@ Public Class GetQues2
 
             End If
 
-            Dim q As String = CStr(a) & "/" & CStr(b) & "-" & CStr(c) & "/" & CStr(d)  'markImpropar
+            Dim q As String = CStr(a) & "/" & CStr(b) & "-" & CStr(c) & "/" & CStr(d)
 
             Question.Add(q)       '問題
 

@@ -97,7 +97,7 @@ Public Class GetQues3
 
             Loop
 
-            Dim q As String = CStr(a) & "/" & CStr(b) & "+" & CStr(c) & "/" & CStr(d) 'markImpropar
+            Dim q As String = CStr(a) & "/" & CStr(b) & "+" & CStr(c) & "/" & CStr(d)
 
             Question.Add(q)  ' 問題
 
