@@ -20,13 +20,13 @@ Public Class GetQues3
 
         Dim a, b, c, d As Integer '計算式の{a/b+c/d}式化分子、分母
 
-        Dim b_ijo As New List(Of String)
-        Dim b_dai As New List(Of String)
+        Dim DividingPairs As New List(Of String)
+        Dim OtherPairs As New List(Of String)
 
 #Region "b値設定"
         ' Each pair is written "smaller%larger", and the larger is a multiple of the smaller. The
         ' first two questions draw from here.
-        With b_ijo
+        With DividingPairs
             .Add("2%4")
             .Add("2%6")
             .Add("2%8")
@@ -38,7 +38,7 @@ Public Class GetQues3
 
         ' In these pairs neither value divides the other, e.g. 4%6 gives LCM 12. Questions 3 to 5
         ' draw from here and use 3 of the 4 pairs.
-        With b_dai
+        With OtherPairs
             .Add("4%6")
             .Add("4%10")
             .Add("6%8")
@@ -51,18 +51,18 @@ Public Class GetQues3
         ' **********************************************
         For i = 1 To 5
 
-            Dim cntrl_random As Integer
+            Dim Pick As Integer
             If i < 3 Then
-                cntrl_random = rnd.Next(0, b_ijo.Count)
+                Pick = rnd.Next(0, DividingPairs.Count)
             Else
-                cntrl_random = rnd.Next(0, b_dai.Count)
+                Pick = rnd.Next(0, OtherPairs.Count)
             End If
 
             Dim b_d() As String
             If i < 3 Then
-                b_d = b_ijo.Item(cntrl_random).Split("%"c)  'b_d={分母値1、分母値2}
+                b_d = DividingPairs.Item(Pick).Split("%"c)  'b_d={分母値1、分母値2}
             Else
-                b_d = b_dai.Item(cntrl_random).Split("%"c)
+                b_d = OtherPairs.Item(Pick).Split("%"c)
             End If
 
             'b_d(0)をランダムでbかdに代入する
@@ -80,9 +80,9 @@ Public Class GetQues3
 
             If i < 3 Then
                 ' Removing the used pair keeps a denominator pair from repeating within one set.
-                b_ijo.RemoveAt(cntrl_random)  '確定した値は要素から外す
+                DividingPairs.RemoveAt(Pick)  '確定した値は要素から外す
             Else
-                b_dai.RemoveAt(cntrl_random)  '確定した値は要素から外す
+                OtherPairs.RemoveAt(Pick)  '確定した値は要素から外す
             End If
 
             ' With a = b, GCD(a, b) equals b, which is at least 2, so the loop runs at least once.
