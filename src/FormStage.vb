@@ -1017,9 +1017,9 @@ Public Class FormStage
 
         'ＥＸ＋記号ラベル挿入
         NextXL += 2
-        Dim lblEx2 As Label = New Label
-        PicQuestionArea.Controls.Add(lblEx2)
-        With lblEx2
+        Dim lblSign2 As Label = New Label
+        PicQuestionArea.Controls.Add(lblSign2)
+        With lblSign2
             .Location = New Point(NextXL, YL)
             .Size = New Size(WA, HA)
             .Font = SFnt
@@ -1033,9 +1033,9 @@ Public Class FormStage
 
         'ＥＸ＋記号ラベル挿入
         NextXL += 2
-        Dim lblEx3 As Label = New Label
-        PicQuestionArea.Controls.Add(lblEx3)
-        With lblEx3
+        Dim lblSign3 As Label = New Label
+        PicQuestionArea.Controls.Add(lblSign3)
+        With lblSign3
             .Location = New Point(NextXL, YL)
             .Size = New Size(WA, HA)
             .Font = SFnt
@@ -1061,9 +1061,9 @@ Public Class FormStage
 
         'ＥＸ＋記号ラベル挿入
         NextXL += 2
-        Dim lblEx As Label = New Label
-        PicQuestionArea.Controls.Add(lblEx)
-        With lblEx
+        Dim lblSign As Label = New Label
+        PicQuestionArea.Controls.Add(lblSign)
+        With lblSign
             .Location = New Point(NextXL, YL)
             .Size = New Size(WA, HA)
             .Font = SFnt
