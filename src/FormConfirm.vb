@@ -10,8 +10,7 @@ Public Class FormConfirm
     Private Sub FormConfirm_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
         System.Media.SystemSounds.Exclamation.Play()
         Dim g As Graphics = Me.CreateGraphics()
-        Dim WarningIcon As Icon = SystemIcons.Warning
-        g.DrawIcon(WarningIcon, 20, 20)
+        g.DrawIcon(SystemIcons.Warning, 20, 20)
         g.Dispose()
     End Sub
 

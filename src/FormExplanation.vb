@@ -99,8 +99,6 @@ Public Class FormExplanation
 
                 'Paintに必要なデータ。
                 Dim DrawString As String = paintdat(0)
-                Dim DrawTarget As String = paintdat(1)
-                Dim DrawFont As Font = DrawBaseFont
 
 
                 '色の調整。
@@ -131,7 +129,7 @@ Public Class FormExplanation
                 e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
 
                 'Paint処理本体。
-                e.Graphics.DrawString(DrawString, DrawFont, DrawStringColor, DrawX, DrawY)
+                e.Graphics.DrawString(DrawString, DrawBaseFont, DrawStringColor, DrawX, DrawY)
             Next
         Next
         DrawBaseFont.Dispose()
